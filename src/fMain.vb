@@ -132,7 +132,7 @@ Partial Public Class fMain
             ' The file path is wrapped in quotes so a folder containing spaces reaches the program
             ' as one argument.
             g_RunProgram(sExe, """" & g_sPath & "\AG" & g_lPL.ToString & "_EULA.rtf""", "", False)
-        ElseIf g_lType = E_TYPE.ET_TRIAL Then
+        ElseIf g_lType = E_TYPE.ET_SOURCECODE Then
             Dim sExe As String = sPath & "\Windows NT\Accessories\Wordpad.exe"
             g_RunProgram(sExe, """" & g_sPath & "\AG" & g_lPL.ToString & "_SC_EULA.rtf""", "", False)
         End If
@@ -180,7 +180,7 @@ Partial Public Class fMain
             Else
                 If g_lType = E_TYPE.ET_TRIAL Or g_lType = E_TYPE.ET_TRIAL Then
                     g_RunProgram(sDevEnvPath, """" & g_sPath & "\AG" & g_lPL.ToString & "_TR.sln""", "", False)
-                ElseIf g_lType = E_TYPE.ET_TRIAL Then
+                ElseIf g_lType = E_TYPE.ET_SOURCECODE Then
                     g_RunProgram(sDevEnvPath, """" & g_sPath & "\AG" & g_lPL.ToString & "_SC.sln""", "", False)
                 End If
             End If

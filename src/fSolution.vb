@@ -72,7 +72,7 @@ Public Class fSolution
         Else
             If g_lType = E_TYPE.ET_TRIAL Or g_lType = E_TYPE.ET_TRIAL Then
                 g_RunProgram(sDevEnvPath, """" & g_sPath & "\AG" & g_lPL.ToString & "_TR.sln""", "", False)
-            ElseIf g_lType = E_TYPE.ET_TRIAL Then
+            ElseIf g_lType = E_TYPE.ET_SOURCECODE Then
                 g_RunProgram(sDevEnvPath, """" & g_sPath & "\AG" & g_lPL.ToString & "_SC.sln""", "", False)
             End If
         End If
