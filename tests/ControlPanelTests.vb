@@ -25,13 +25,12 @@ Public Class ControlPanelTests
         g_lType = E_TYPE.ET_SOURCECODE
         g_sPath = mp_sStubs
         IO.File.Delete(mp_sTemp & "/stubs.log")
+        RemoveAppPaths()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If mp_oListener IsNot Nothing Then mp_oListener.Close()
-        For Each sExe As String In {"devenv.exe", "VB6.EXE", "MSACCESS.EXE"}
-            Registry.LocalMachine.DeleteSubKeyTree(mp_sAppPaths & sExe, False)
-        Next
+        RemoveAppPaths()
         For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
             oForm.Dispose()
         Next
@@ -287,6 +286,12 @@ Public Class ControlPanelTests
     Private Shared Function Pixel(ByVal oForm As Form) As Color
         Return CType(oForm.BackgroundImage, Bitmap).GetPixel(0, 0)
     End Function
+
+    Private Shared Sub RemoveAppPaths()
+        For Each sExe As String In {"devenv.exe", "VB6.EXE", "MSACCESS.EXE"}
+            Registry.LocalMachine.DeleteSubKeyTree(mp_sAppPaths & sExe, False)
+        Next
+    End Sub
 
     Private Shared Sub Register(ByVal sExe As String, ByVal sPath As String)
         Registry.LocalMachine.CreateSubKey(mp_sAppPaths & sExe).SetValue("", sPath)
