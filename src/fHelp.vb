@@ -181,7 +181,7 @@ Public Class fHelp
            GetMailBody(E_MAILBODY.MB_DONOTDELETE))
       End With
       ' The repaint clears what the mail popup left, and Paint enables the frames again.
-      Me.Invalidate()
+      Me.Refresh()
       mp_oCRF.Enabled = True
    End Sub
 

@@ -149,8 +149,8 @@ Partial Public Class fMain
             .SendMailPopup("Bug Report - ActiveGantt" & (g_lPL.ToString) & " " & g_sVersion & " " & g_lDir.ToString, GetMailBody(E_MAILBODY.MB_DONOTDELETE))
         End With
 
-        ' The repaint queued here also runs Form_Paint, which sets mp_oCRF.Enabled back to True.
-        Me.Invalidate()
+        ' The repaint done here also runs Form_Paint, which sets mp_oCRF.Enabled back to True.
+        Me.Refresh()
 
         'REACTIVATE THE FORM
         mp_oCRF.Enabled = True

@@ -153,7 +153,7 @@ Public Class fUtilities
     End Sub
 
     Private Sub cmdDownloadUpdates_Click(ByVal sender As Object) Handles cmdDownloadUpdates.Click
-        ' Frames are off while the update check blocks. Invalidate repaints the form, and Paint
+        ' Frames are off while the update check blocks. Refresh repaints the form, and Paint
         ' turns them back on.
         mp_oCRF.Enabled = False
         Me.Cursor = Cursors.WaitCursor
@@ -161,7 +161,7 @@ Public Class fUtilities
         g_CheckForNewerVersion()
 
         Me.Cursor = Cursors.Default
-        Me.Invalidate()
+        Me.Refresh()
         mp_oCRF.Enabled = True
     End Sub
 
