@@ -157,6 +157,9 @@ Public Class ControlPanelTests
         Assert.Equal("VB6.EXE " & mp_sStubs & "\AGVCCONVB6\AGVCCONVB6.vbp", StubLog(2)(1))
         Assert.Null(Click(oSolution, lCol1, lRow3))
         Assert.Equal("MSACCESS.EXE " & mp_sStubs & "\AGVCCONACC2003\AGVCCONACC2003.mdb", StubLog(3)(2))
+        g_lType = E_TYPE.ET_SOURCECODE
+        Assert.Null(Click(oSolution, lCol1, lRow2))
+        Assert.Equal("devenv.exe " & mp_sStubs & "\AGVC_SC.sln", StubLog(4)(3))
     End Sub
 
     <Fact>
