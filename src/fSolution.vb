@@ -9,7 +9,7 @@ Public Class fSolution
     Private WithEvents cmdVB6 As clsButton
     Private WithEvents cmdAccess As clsButton
     Private WithEvents cmdExit As clsButton
-    Private Sub fHelp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub fSolution_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         mp_oCRF = New clsReversibleFrames(Me)
         mp_oButtons = New ArrayList
         lblType.Left = 34
@@ -30,10 +30,10 @@ Public Class fSolution
             oStream = oAssembly.GetManifestResourceStream("AGCP.SolutionVCNET45.png")
         End If
         Me.BackgroundImage = Bitmap.FromStream(oStream)
-        cmdMFC = New clsButton(lCol1, lRow2, CInt(lRectangleWidth), CInt(lNormalHeight), CType(Me, System.Windows.Forms.Form), mp_oCRF, mp_oButtons)
-        cmdVB6 = New clsButton(lCol3, lRow2, CInt(lRectangleWidth), CInt(lNormalHeight), CType(Me, System.Windows.Forms.Form), mp_oCRF, mp_oButtons)
-        cmdAccess = New clsButton(lCol1, lRow3, CInt(lRectangleWidth), CInt(lNormalHeight), CType(Me, System.Windows.Forms.Form), mp_oCRF, mp_oButtons)
-        cmdExit = New clsButton(lCol4, lRow3, CInt(lNormalWidth), CInt(lNormalHeight), CType(Me, System.Windows.Forms.Form), mp_oCRF, mp_oButtons)
+        cmdMFC = New clsButton(lCol1, lRow2, CInt(lRectangleWidth), CInt(lNormalHeight), Me, mp_oCRF, mp_oButtons)
+        cmdVB6 = New clsButton(lCol3, lRow2, CInt(lRectangleWidth), CInt(lNormalHeight), Me, mp_oCRF, mp_oButtons)
+        cmdAccess = New clsButton(lCol1, lRow3, CInt(lRectangleWidth), CInt(lNormalHeight), Me, mp_oCRF, mp_oButtons)
+        cmdExit = New clsButton(lCol4, lRow3, CInt(lNormalWidth), CInt(lNormalHeight), Me, mp_oCRF, mp_oButtons)
     End Sub
     Private Sub Form_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
         mp_MouseActions(e, E_MOUSEACTIONS.MA_CLICK)
