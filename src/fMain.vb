@@ -7,7 +7,7 @@ Partial Public Class fMain
     'BEFORE THEY WERE DRAWN.
     Friend mp_oCRF As clsReversibleFrames
 
-    '    'A COLLECTION TO TRACK BUTTONS
+    'A COLLECTION TO TRACK BUTTONS
     Friend mp_oButtons As ArrayList = New ArrayList
 
     'A CLASS MODULE WHICH ALLOWS THE BUTTON TO BE MOVED OR BUTTONED
@@ -138,15 +138,15 @@ Partial Public Class fMain
         End If
     End Sub
 
-    Private Sub cmdReportBug_Click1(ByVal sender As Object) Handles cmdReportBug.Click
+    Private Sub cmdReportBug_Click(ByVal sender As Object) Handles cmdReportBug.Click
         'DISABLE THE FORM
         mp_oCRF.Enabled = False
 
         'REPORT A BUG
-        Dim MAPI As New MAPI
-        With MAPI
+        Dim oMAPI As New MAPI
+        With oMAPI
             .AddRecipientTo("support@vendor.example")
-            .SendMailPopup("Bug Report - ActiveGantt" & (g_lPL.ToString) & " " & g_sVersion & " " & g_lDir.ToString, GetMailBody(E_MAILBODY.MB_DONOTDELETE))
+            .SendMailPopup("Bug Report - ActiveGantt" & g_lPL.ToString & " " & g_sVersion & " " & g_lDir.ToString, GetMailBody(E_MAILBODY.MB_DONOTDELETE))
         End With
 
         ' The repaint done here also runs Form_Paint, which sets mp_oCRF.Enabled back to True.
@@ -156,7 +156,7 @@ Partial Public Class fMain
         mp_oCRF.Enabled = True
     End Sub
 
-    Private Sub cmdUtilities_Click1(ByVal sender As Object) Handles cmdUtilities.Click
+    Private Sub cmdUtilities_Click(ByVal sender As Object) Handles cmdUtilities.Click
         Dim fUtil As New fUtilities
         fUtil.ShowDialog(Me)
     End Sub
@@ -208,7 +208,7 @@ Partial Public Class fMain
     ''' The form is borderless with no control box, so this button gives the visible way to close
     ''' it.
     ''' </summary>
-    Private Sub cmdExit_Click1(ByVal sender As Object) Handles cmdExit.Click
+    Private Sub cmdExit_Click(ByVal sender As Object) Handles cmdExit.Click
         Me.Close()
     End Sub
 #End Region

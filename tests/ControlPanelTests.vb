@@ -104,7 +104,7 @@ Public Class ControlPanelTests
         Dim oUtilities As fUtilities = Shown(New fUtilities)
         Dim aCases(,) As Object = {
             {oMain, lCol1, lRow3, "cmdTwitter_Click"}, {oMain, lCol2, lRow3, "cmdFacebook_Click"},
-            {oMain, lCol3, lRow3, "cmdOnlineStore_Click"}, {oMain, lCol4, lRow1, "cmdReportBug_Click1"},
+            {oMain, lCol3, lRow3, "cmdOnlineStore_Click"}, {oMain, lCol4, lRow1, "cmdReportBug_Click"},
             {oMain, lCol2, lRow2, "cmdSolution_Click"}, {oHelp, lCol1, lRow2, "cmdOnlineHelp_Click"},
             {oHelp, lCol2, lRow2, "cmdGettingStarted_Click"}, {oHelp, lCol4, lRow2, "cmdLocalHelp_Click"},
             {oHelp, lCol1, lRow3, "cmdKnownIssues_Click"}, {oHelp, lCol3, lRow3, "cmdRequestHelp_Click"},
