@@ -50,12 +50,12 @@ Public Class fHelp
       Me.lblProduct.Top = 24
       Me.lblProduct.Text = "ActiveGantt" & g_lPL.ToString()
 
-      Dim a As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+      Dim oAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
       ' The name must match the embedded resource exactly; a missing one gives Nothing and
       ' FromStream fails. The stream stays open because an Image from FromStream needs it for its
       ' whole life.
-      Dim s As System.IO.Stream = a.GetManifestResourceStream("AGCP.help.png")
-      Me.BackgroundImage = System.Drawing.Image.FromStream(s)
+      Dim oStream As System.IO.Stream = oAssembly.GetManifestResourceStream("AGCP.help.png")
+      Me.BackgroundImage = System.Drawing.Image.FromStream(oStream)
 
       cmdOnlineHelp = New clsButton(lCol1, lRow2, CInt(lNormalWidth), CInt(lNormalHeight), Me, mp_oCRF, Me.mp_oButtons)
       cmdGettingStarted = New clsButton(lCol2, lRow2, CInt(lRectangleWidth), CInt(lNormalHeight), Me, mp_oCRF, Me.mp_oButtons)
@@ -172,7 +172,7 @@ Public Class fHelp
 
    Private Sub cmdRequestHelp_Click(ByVal sender As System.Object) Handles cmdRequestHelp.Click
       'Stop reversible frames from appearing now, form will be
-      'invalidated soon, not erasing all reversible frames since
+      'repainted below, not erasing all reversible frames since
       'this request comes from the toolbar, low priority request
       mp_oCRF.Enabled = False
       With New MAPI
