@@ -39,7 +39,7 @@ Public Class clsReversibleFrames
     Public Sub DrawReversibleFrame(ByVal X1 As Integer, ByVal Y1 As Integer, ByVal lWidth As Integer, ByVal lHeight As Integer)
         Dim rectFrame As System.Drawing.Rectangle, rectBoundFrame As System.Drawing.Rectangle
         Dim FramePoint As System.Drawing.Point, BoundFramePoint As System.Drawing.Point
-        Dim FrameSize As System.Drawing.Size, BoundFrameSize As System.Drawing.Size
+        Dim FrameSize As System.Drawing.Size
 
         'check whether functionality is enabled
         If mp_bEnabled = False Then Exit Sub
@@ -73,7 +73,7 @@ Public Class clsReversibleFrames
 
         Dim rectFrame As System.Drawing.Rectangle, rectBoundFrame As System.Drawing.Rectangle
         Dim FramePoint As System.Drawing.Point, BoundFramePoint As System.Drawing.Point
-        Dim FrameSize As System.Drawing.Size, BoundFrameSize As System.Drawing.Size, lIndex As Integer
+        Dim FrameSize As System.Drawing.Size, lIndex As Integer
 
         'check whether functionality is enabled
         If mp_bEnabled = False Then Exit Sub
@@ -115,7 +115,7 @@ Public Class clsReversibleFrames
     Public Sub ForceEraseReversibleFrames()
         Dim rectFrame As System.Drawing.Rectangle, rectBoundFrame As System.Drawing.Rectangle
         Dim FramePoint As System.Drawing.Point, BoundFramePoint As System.Drawing.Point
-        Dim FrameSize As System.Drawing.Size, BoundFrameSize As System.Drawing.Size, lIndex As Integer
+        Dim FrameSize As System.Drawing.Size, lIndex As Integer
 
         'check whether functionality is enabled
         If mp_bEnabled = False Then Exit Sub
